@@ -58,6 +58,15 @@ Public Class DropboxAuthenticatorUi
         Return challenge
     End Function
 
+    ''' <summary>
+    ''' Dropbox's authorise page for this app key and PKCE challenge.
+    ''' </summary>
+    Private Function GetAuthorizeUrl(appKey As String, codeChallenge As String) As String
+        ' token_access_type=offline asks for a refresh token as well as the short-lived access
+        ' token.
+        Return "https://" & String.Format("www.dropbox.com/oauth2/authorize?token_access_type=offline&client_id={0}&response_type=code&code_challenge={1}&code_challenge_method=S256", appKey, codeChallenge)
+    End Function
+
     Public Function Authenticate(parent As Windows.Window, settings As DropboxBackupAppFileSystemSettings) As Boolean
         Dim success As Boolean
         ___BRDebug.EnterMethod2(DebugMode.Debug, "", "Authenticate", "D:\Developer\Repos\MyriadPlayout6\Tools\MyriadSyncCore6.Ui\Dropbox\DropboxAuthenticatorUi.vb", 54)
@@ -70,9 +79,7 @@ Public Class DropboxAuthenticatorUi
             Dim codeChallenge As String = CreateCodeChallenge(codeVerifier)
             ' 3. Navigate to Dropbox website to acquire the authorisation code
             Const AppKey = "YOUR_DROPBOX_APP_KEY"
-            ' token_access_type=offline asks for a refresh token as well as the short-lived access
-            ' token.
-            Dim redirectUri = "https://" & String.Format("www.dropbox.com/oauth2/authorize?token_access_type=offline&client_id={0}&response_type=code&code_challenge={1}&code_challenge_method=S256", AppKey, codeChallenge)
+            Dim redirectUri = GetAuthorizeUrl(AppKey, codeChallenge)
             Dim wnd As New DropboxAuthWindow(AppKey)
             wnd.Owner = parent
             wnd.DropboxAuthUri = New Uri(redirectUri)
@@ -87,6 +94,8 @@ Public Class DropboxAuthenticatorUi
                 ' TokenExpires is in seconds, so 14400 puts the expiry four hours after now.
                 settings.AuthExpiryUtc = (Now.AddSeconds(wnd.TokenExpires)).ToUniversalTime
                 settings.AccountId = wnd.AccountId
+                _AccountId = settings.AccountId
+                _authTokenExpiryDateUtc = settings.AuthExpiryUtc
             End If
         Finally
             ' 'On error' on exception - wish there was a more straight forward way
@@ -118,7 +127,7 @@ Public Class DropboxAuthenticatorUi
         ' 2. Hash the codeVerifier using SHA256, and Base64Url-encode it; this is our codeChallenge
         ' 3. Navigate to Dropbox website to acquire the authorisation code
 
-        Dim dropboxAuth As New DropboxAuthUi
+        Dim dropboxAuth As New DropboxAuthenticatorUi
         Dim codeVerifier As String = dropboxAuth.CreateCodeVerifier
         Dim codeChallenge = dropboxAuth.CreateCodeChallenge(codeVerifier)
         Const AppKey = "YOUR_DROPBOX_APP_KEY"
@@ -137,6 +146,9 @@ Public Class DropboxAuthenticatorUi
                 ' Only a completed exchange counts as success. Any HTTP or parsing error is
                 ' reported here instead.
                 Await GetDropboxTokenFromCodeAsync(code, codeVerifier, settings)
+                settings.IsAuthenticated = True
+                _AccountId = settings.AccountId
+                _authTokenExpiryDateUtc = settings.AuthExpiryUtc
                 success = True
             Catch ex As Exception
                 ___BRDebug.ReportError(Localisation.My.Resources.InternetResources.AcquiringDropboxAuthorisationErrorText, ex, False)
@@ -154,12 +166,35 @@ Public Class DropboxAuthenticatorUi
     ''' <param name="settings"></param>
     ''' <remarks></remarks>
     Private Async Function GetDropboxTokenFromCodeAsync(code As String, codeVerifier As String, settings As DropboxBackupAppFileSystemSettings) As Task
+        Const AppKey = "YOUR_DROPBOX_APP_KEY"
+        Dim myconscol = (Await RequestDropboxTokenAsync(code, codeVerifier, AppKey)).Children
+        ' Unknown fields are ignored, and any field missing from the response
+        ' keeps its earlier value.
+        For Each jp As JProperty In myconscol
+            Select Case jp.Name
+                Case "access_token"
+                    settings.AccessToken = jp.Value
+                Case "expires_in"
+                    ' expires_in is in seconds. For example, 14400 gives
+                    ' UtcNow plus four hours.
+                    settings.AuthExpiryUtc = Date.UtcNow + TimeSpan.FromSeconds(Val(jp.Value.Value(Of Integer)()))
+                Case "refresh_token"
+                    settings.RefreshToken = jp.Value
+                Case "account_id"
+                    settings.AccountId = jp.Value
+            End Select
+        Next
+    End Function
+
+    ''' <summary>
+    ''' Posts the code to Dropbox's token endpoint and returns the parsed response. Shared with
+    ''' DropboxAuthWindow, which makes the same exchange.
+    ''' </summary>
+    Friend Shared Async Function RequestDropboxTokenAsync(code As String, codeVerifier As String, appKey As String) As Task(Of JObject)
         ' https://www.dropbox.com/developers/documentation/http/documentation#oauth2-token
         Using httpClient As New HttpClient
 
             With httpClient
-                Const AppKey = "YOUR_DROPBOX_APP_KEY"
-
                 Using req As New HttpRequestMessage(HttpMethod.Post, "https://api.dropboxapi.com/oauth2/token")
                     Using content As New MultipartFormDataContent
                         content.Add(New StringContent(code), "code")
@@ -171,23 +206,7 @@ Public Class DropboxAuthenticatorUi
                         Using resp = Await .SendAsync(req)
                             ' Throws on any non-success status before settings are touched.
                             resp.EnsureSuccessStatusCode()
-                            Dim myconscol = JObject.Parse(Await resp.Content.ReadAsStringAsync).Children
-                            ' Unknown fields are ignored, and any field missing from the response
-                            ' keeps its earlier value.
-                            For Each jp As JProperty In myconscol
-                                Select Case jp.Name
-                                    Case "access_token"
-                                        settings.AccessToken = jp.Value
-                                    Case "expires_in"
-                                        ' expires_in is in seconds. For example, 14400 gives
-                                        ' UtcNow plus four hours.
-                                        settings.AuthExpiryUtc = Date.UtcNow + TimeSpan.FromSeconds(Val(jp.Value.Value(Of Integer)()))
-                                    Case "refresh_token"
-                                        settings.RefreshToken = jp.Value
-                                    Case "account_id"
-                                        settings.AccountId = jp.Value
-                                End Select
-                            Next
+                            Return JObject.Parse(Await resp.Content.ReadAsStringAsync)
                         End Using
                     End Using
                 End Using
