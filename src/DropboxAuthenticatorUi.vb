@@ -167,17 +167,17 @@ Public Class DropboxAuthenticatorUi
     ''' <remarks></remarks>
     Private Async Function GetDropboxTokenFromCodeAsync(code As String, codeVerifier As String, settings As DropboxBackupAppFileSystemSettings) As Task
         Const AppKey = "YOUR_DROPBOX_APP_KEY"
-        Dim myconscol = (Await RequestDropboxTokenAsync(code, codeVerifier, AppKey)).Children
+        Dim tokenProperties = (Await RequestDropboxTokenAsync(code, codeVerifier, AppKey)).Children
         ' Unknown fields are ignored, and any field missing from the response
         ' keeps its earlier value.
-        For Each jp As JProperty In myconscol
+        For Each jp As JProperty In tokenProperties
             Select Case jp.Name
                 Case "access_token"
                     settings.AccessToken = jp.Value
                 Case "expires_in"
                     ' expires_in is in seconds. For example, 14400 gives
                     ' UtcNow plus four hours.
-                    settings.AuthExpiryUtc = Date.UtcNow + TimeSpan.FromSeconds(Val(jp.Value.Value(Of Integer)()))
+                    settings.AuthExpiryUtc = Date.UtcNow + TimeSpan.FromSeconds(jp.Value.Value(Of Integer)())
                 Case "refresh_token"
                     settings.RefreshToken = jp.Value
                 Case "account_id"
