@@ -51,11 +51,9 @@ Public Class DropboxAuthenticatorUi
     ''' in the authorise URL.
     ''' </summary>
     Private Function CreateCodeChallenge(verifier As String) As String
-        Dim challenge As String
         Using sha As New SHA256Managed
-            challenge = Base64Encode(sha.ComputeHash(Encoding.UTF8.GetBytes(verifier)))
+            Return Base64Encode(sha.ComputeHash(Encoding.UTF8.GetBytes(verifier)))
         End Using
-        Return challenge
     End Function
 
     ''' <summary>
@@ -64,7 +62,7 @@ Public Class DropboxAuthenticatorUi
     Private Function GetAuthorizeUrl(appKey As String, codeChallenge As String) As String
         ' token_access_type=offline asks for a refresh token as well as the short-lived access
         ' token.
-        Return "https://" & String.Format("www.dropbox.com/oauth2/authorize?token_access_type=offline&client_id={0}&response_type=code&code_challenge={1}&code_challenge_method=S256", appKey, codeChallenge)
+        Return String.Format("https://www.dropbox.com/oauth2/authorize?token_access_type=offline&client_id={0}&response_type=code&code_challenge={1}&code_challenge_method=S256", appKey, codeChallenge)
     End Function
 
     Public Function Authenticate(parent As Windows.Window, settings As DropboxBackupAppFileSystemSettings) As Boolean
@@ -79,10 +77,10 @@ Public Class DropboxAuthenticatorUi
             Dim codeChallenge As String = CreateCodeChallenge(codeVerifier)
             ' 3. Navigate to Dropbox website to acquire the authorisation code
             Const AppKey = "YOUR_DROPBOX_APP_KEY"
-            Dim redirectUri = GetAuthorizeUrl(AppKey, codeChallenge)
+            Dim authorizeUrl = GetAuthorizeUrl(AppKey, codeChallenge)
             Dim wnd As New DropboxAuthWindow(AppKey)
             wnd.Owner = parent
-            wnd.DropboxAuthUri = New Uri(redirectUri)
+            wnd.DropboxAuthUri = New Uri(authorizeUrl)
             ' This must be the verifier the challenge was made from, or the code exchange is
             ' rejected.
             wnd.CodeVerifier = codeVerifier
@@ -127,13 +125,12 @@ Public Class DropboxAuthenticatorUi
         ' 2. Hash the codeVerifier using SHA256, and Base64Url-encode it; this is our codeChallenge
         ' 3. Navigate to Dropbox website to acquire the authorisation code
 
-        Dim dropboxAuth As New DropboxAuthenticatorUi
-        Dim codeVerifier As String = dropboxAuth.CreateCodeVerifier
-        Dim codeChallenge = dropboxAuth.CreateCodeChallenge(codeVerifier)
+        Dim codeVerifier As String = CreateCodeVerifier()
+        Dim codeChallenge = CreateCodeChallenge(codeVerifier)
         Const AppKey = "YOUR_DROPBOX_APP_KEY"
         Try
             ' A failure to open the browser ends the attempt before the user is asked for a code.
-            Process.Start(dropboxAuth.GetAuthorizeUrl(AppKey, codeChallenge))
+            Process.Start(GetAuthorizeUrl(AppKey, codeChallenge))
         Catch ex As Exception
             ___BRDebug.ReportError(Localisation.My.Resources.InternetResources.NavigatingToTheDropboxWebsiteErrorText, ex, False)
             Return False
@@ -200,7 +197,7 @@ Public Class DropboxAuthenticatorUi
                         content.Add(New StringContent(code), "code")
                         content.Add(New StringContent("authorization_code"), "grant_type")
                         content.Add(New StringContent(codeVerifier), "code_verifier")
-                        content.Add(New StringContent(AppKey), "client_id")
+                        content.Add(New StringContent(appKey), "client_id")
                         req.Content = content
 
                         Using resp = Await .SendAsync(req)
