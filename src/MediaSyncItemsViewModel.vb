@@ -64,7 +64,7 @@ Public Class MediaSyncItemsViewModel
                     description = $"{myModel.MediaStartID} - {myModel.MediaEndID}"
                 Case SyncItemTypesEnum.MediaTypeMigrationItem ' MediaType = 1
                     Dim myModel As MediaSyncGroupMediaType = DirectCast(Model, MediaSyncGroupMediaType)
-                    description = $"{myModel.MediaItemType.ToString}"
+                    description = myModel.MediaItemType.ToString
                 Case Else
                     description = Localisation.My.Resources.GeneralResources.UnknownTypeText
             End Select
